@@ -41,8 +41,8 @@ Public Class HMapDGM2
                     hAlign.SetDatabaseDefaults()
 
                     ' Segment i runs from vertex i to vertex i+1, so n vertices give n-1
-                    ' segments, e.g. 4 vertices give segments 0 to 2.
-                    For i As Integer = 0 To refPL.NumberOfVertices - 2
+                    ' segments, or n if closed.
+                    For i As Integer = 0 To refPL.NumberOfVertices - If(refPL.Closed, 1, 2)
                         Dim bulge As Double = refPL.GetBulgeAt(i)
                         ' Zero bulge means a straight segment; any other value means an arc.
                         If bulge = 0 Then

@@ -1,6 +1,5 @@
 Namespace Global.TORTERIO.TORTERIOAcadConn
     Public Module TORTERIOAcTools
-        ''' <summary>Wahl eines Objekts der Klassen geomNames, sonst Nothing</summary>
         Public Function selectSingle_byGeomName(trans As Transaction, doc As Document, prompt As String, geomNames As String(), mode As Teigha.DatabaseServices.OpenMode, flag As Boolean) As DBObject
             Dim res = doc.Editor.GetEntity(prompt)
             If res.Status <> Bricscad.EditorInput.PromptStatus.OK OrElse Not geomNames.Contains(res.ObjectId.ObjectClass.Name) Then Return Nothing

@@ -55,7 +55,7 @@ Namespace Global.Teigha.DatabaseServices
 		End Function
 	End Class
 	Public Class Polyline : Inherits DBObject
-		Public Points As New List(Of Point2d), Bulges As New List(Of Double)
+		Public Points As New List(Of Point2d), Bulges As New List(Of Double), Closed As Boolean
 		Function NumberOfVertices() As Integer
 			Return Points.Count
 		End Function
@@ -63,10 +63,10 @@ Namespace Global.Teigha.DatabaseServices
 			Return Bulges(i)
 		End Function
 		Function GetLineSegment2dAt(i As Integer) As LineSegment2d
-			Return New LineSegment2d With {.StartPoint = Points(i), .EndPoint = Points(i + 1)}
+			Return New LineSegment2d With {.StartPoint = Points(i), .EndPoint = Points((i + 1) Mod Points.Count)}
 		End Function
 		Function GetArcSegment2dAt(i As Integer) As CircularArc2d
-			Return New CircularArc2d(Points(i), Points(i + 1), Bulges(i))
+			Return New CircularArc2d(Points(i), Points((i + 1) Mod Points.Count), Bulges(i))
 		End Function
 	End Class
 	Public Class BlockTableRecord : Inherits DBObject
@@ -122,8 +122,8 @@ Namespace EditorInput
 		Function GetEntity(prompt As String) As PromptEntityResult
 			Console.WriteLine(prompt)
 			Dim v = Console.ReadLine().Split(" "c, StringSplitOptions.RemoveEmptyEntries)
-			Dim pl As New Polyline
-			For i = 0 To v.Length - 1 Step 3
+			Dim pl As New Polyline With {.Closed = v.Length Mod 3 = 1}
+			For i = 0 To v.Length - 2 Step 3
 				pl.Points.Add(New Point2d With {.Z = New Complex(v(i), v(i + 1))})
 				pl.Bulges.Add(v(i + 2))
 			Next

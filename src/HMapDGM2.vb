@@ -26,8 +26,6 @@ Public Class HMapDGM2
 
         Try
             Dim doc As Document = Bricscad.ApplicationServices.Application.DocumentManager.MdiActiveDocument
-            Dim ed As Editor = doc.Editor
-
             doclock_ = doc.LockDocument
 
             trans = doc.Database.TransactionManager.StartTransaction
